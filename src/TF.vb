@@ -1,0 +1,208 @@
+Imports System.ComponentModel
+Imports System.IO
+Imports System.Net.NetworkInformation
+Imports System.Xml
+Imports System.Xml.Serialization
+
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Public Class TF
+    Inherits System.Windows.Forms.Form
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    Friend WithEvents SerialPort1 As System.IO.Ports.SerialPort
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents FileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HelpToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LoadSetupToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveSetupToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents WritekmcToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CommToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents SS_StatusLabel As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents InstructionsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AboutDorsaLorToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ClearSetupToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CB_ButtonTables As System.Windows.Forms.ComboBox
+    Friend WithEvents Label_ButtonTable As System.Windows.Forms.Label
+    Friend WithEvents DownloadSetupFromLCDToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ImportNewGlassToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ImportNewButtonTableToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ChangeButtonNamesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+
+    Friend WithEvents TC_Main_ButtonTable As System.Windows.Forms.TabPage
+    Friend WithEvents BUTT_SaveButtTable As System.Windows.Forms.Button
+    Friend WithEvents DGV_ButtonTable As System.Windows.Forms.DataGridView
+    Friend WithEvents DGV_ButtonTable_Use As System.Windows.Forms.DataGridViewCheckBoxColumn
+    Friend WithEvents DGV_ButtonTable_Roll As System.Windows.Forms.DataGridViewCheckBoxColumn
+    Friend WithEvents DGV_ButtonTable_CLCSButton As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGV_ButtonTable_Address As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGV_ButtonTable_SR As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
+    Friend WithEvents TB_ServingInstructions As System.Windows.Forms.TextBox
+    Friend WithEvents TB_Trick As System.Windows.Forms.TextBox
+    Friend WithEvents TB_CockName3 As System.Windows.Forms.TextBox
+    Friend WithEvents TB_CockName2 As System.Windows.Forms.TextBox
+    Friend WithEvents TB_CockName1 As System.Windows.Forms.TextBox
+    Friend WithEvents TB_GlassInstruct As System.Windows.Forms.TextBox
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents NUD_Button As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents CB_Glass As System.Windows.Forms.ComboBox
+    Friend WithEvents BUTT_RemoveCocktail As System.Windows.Forms.Button
+    Friend WithEvents BUTT_AddCocktail As System.Windows.Forms.Button
+    Friend WithEvents CB_Cocktail As System.Windows.Forms.ComboBox
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents BUTT_Remove_Dual As System.Windows.Forms.Button
+    Friend WithEvents DGV_Dual As System.Windows.Forms.DataGridView
+    Friend WithEvents DGV_Dual_Button As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGV_Dual_SyrupButton As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGV_Dual_Name_1 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGV_Dual_Name_2 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGV_Dual_Name_3 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGV_Dual_Type As System.Windows.Forms.DataGridViewComboBoxColumn
+    Friend WithEvents BUTT_Add_Dual As System.Windows.Forms.Button
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents TB_PS3Name As System.Windows.Forms.TextBox
+    Friend WithEvents TB_PS2Name As System.Windows.Forms.TextBox
+    Friend WithEvents TB_PS1Name As System.Windows.Forms.TextBox
+    Friend WithEvents BUTT_Remove_Single As System.Windows.Forms.Button
+    Friend WithEvents BUTT_Add_Single As System.Windows.Forms.Button
+    Friend WithEvents DGV_Single As System.Windows.Forms.DataGridView
+    Friend WithEvents DGV_Single_Button As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGV_Single_Brand_1 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGV_Single_Brand_2 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGV_Single_Brand_3 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGV_Single_Type As System.Windows.Forms.DataGridViewComboBoxColumn
+    Friend WithEvents TC_Main As System.Windows.Forms.TabControl
+    Friend WithEvents TC_CocktailExtensions As System.Windows.Forms.TabPage
+    Friend WithEvents BUTT_RemoveExtension As System.Windows.Forms.Button
+    Friend WithEvents BUTT_AddExtension As System.Windows.Forms.Button
+    Friend WithEvents DGV_CocktailExtensions As System.Windows.Forms.DataGridView
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents CB_Extension As System.Windows.Forms.ComboBox
+    Friend WithEvents DGV_CocktailExtensions_Button As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGV_CocktailExtensions_Name As System.Windows.Forms.DataGridViewTextBoxColumn
+
+    Friend Const SoftwareVersion As String = "1.42.6"     '' VERSION NUMBER OF THIS SOFTWARE
+    Friend COMport As String
+    Friend SerialError As Boolean
+    Friend Online As Boolean
+    ''' <summary>
+    ''' This starts as True, and field initializers run before the body of New, so it already holds
+    ''' True while InitializeComponent builds the controls.
+    ''' </summary>
+    Friend DisableEvents As Boolean = True
+    Friend POStype As Integer
+    Friend FactoryRunning As Boolean = True
+    Friend HardWareVersion As Decimal
+    Friend ScreenUploadVersion As Decimal
+    ''' <summary>
+    ''' This constant has the same name as the Visual Basic runtime constant, so inside this class
+    ''' it is the one used, and it holds a Char rather than a String.
+    ''' </summary>
+    Friend Const vbTab As Char = ControlChars.Tab
+    ''' <summary>
+    ''' Chr(34) is the double-quote character.
+    ''' </summary>
+    Friend Const CQuote As Char = Chr(34)
+
+    Friend Const SerSendPause As Integer = 20
+    Friend Const SerDelay As Integer = 20
+
+    ''' <summary>
+    ''' This is a compile-time constant, so any change only takes effect once the program is
+    ''' rebuilt.
+    ''' </summary>
+    Friend Const MAX_BUTTONS As Integer = 160   ' max number of buttons, change for LED displays
+    ''' <summary>
+    ''' Each list starts empty, so code can read Count or loop over it without a Nothing check.
+    ''' </summary>
+    Friend Buttons As New List(Of objButton)
+    Friend ButtonPS1 As New objButton
+    Friend ButtonPS2 As New objButton
+    Friend ButtonPS3 As New objButton
+    Friend Singles As New List(Of objSingle)
+    Friend Duals As New List(Of objDual)
+    Friend Cocks As New List(Of objCocktail)
+
+    Friend PrevButton As Integer
+    Friend PrevCockName As String
+
+    Public bsExtensions As New BindingSource
+    Public Extensions As New SortableBindingList(Of objExtension)
+
+
+    Friend MenuButtons As New List(Of objMenuButton)
+
+    '' This list is for the button names that actually go on the buttons
+    Friend ButtonNames_Singles As New List(Of String)       ' This list is for the button names that actually go on the buttons
+    Friend ButtonNames_Duals As New List(Of String)         ' ""
+    ''' <summary>
+    ''' Unlike the lists beside it, this string starts as Nothing until it is assigned.
+    ''' </summary>
+    Friend ButtonNames_Cocktail As String                   '' "" Cocktails, one command is shared, just a cocktail menu button, so only one entry
+    Friend ButtonColors_Singles As New List(Of Integer)     '' Holds the selected glass for each button, so the soft knows where to extend
+    Friend ButtonColors_Duals As New List(Of Integer)       '' ""
+    ''' <summary>
+    ''' New Integer gives 0, the same as leaving the field uninitialised.
+    ''' </summary>
+    Friend ButtonColors_Cocktail As New Integer             '' "" Cocktails
+
+    '' This class is used for the import/export of the button table.
+    Friend ButtonTable As New objButtonTable
+
+    '' directories of interest
+    Friend CurrentFileName As String
+    ''' <summary>
+    ''' Field initializers run in declaration order, so DIR_Data must stay above the folder paths
+    ''' built from it, and DIR_Setup above DefaultSetupFile. Otherwise those paths would be built
+    ''' from Nothing and resolve to the drive root. The Common Documents folder is shared by every
+    ''' Windows user on the machine.
+    ''' </summary>
+    Friend DIR_Data As String = System.Environment.GetFolderPath(Environment.SpecialFolder.CommonDocuments) & "\TORSATRA\Tower Loader"
+    ''' <summary>
+    ''' Each subfolder path is simply DIR_Data plus a fixed suffix; nothing here creates the folder
+    ''' on disk.
+    ''' </summary>
+    Friend DIR_Setup As String = DIR_Data & "\Setup Files"
+    Friend DIR_Glasses As String = DIR_Data & "\Glasses"
+    Friend DIR_ButtonTable As String = DIR_Data & "\Button Tables"
+    Friend DIR_Backup As String = DIR_Data & "\Backup"
+
+    '' Default Setup file.
+    Friend DefaultSetupFile As String = DIR_Setup & "\Current.xml"
+
+    ''' <summary>
+    ''' By the time InitializeComponent runs, every field initializer above has already run,
+    ''' including the folder paths and the empty lists.
+    ''' </summary>
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        ' The Finally makes sure the base form is disposed even if disposing the designer
+        ' components throws.
+        Try
+            ' components stays Nothing when the designer added no container-owned components, so
+            ' it is checked before use.
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+End Class
