@@ -21,16 +21,16 @@ Module FileFunctions
         Return arr(UBound(arr))
     End Function
     Friend Function UpOneDirectory(ByVal filename As String) As String
-        ' Throws when the path holds no backslash.
-        Return filename.Substring(0, filename.LastIndexOf("\"))
+        ' Cuts at the last "\" or "/"; throws when the path holds neither.
+        Return filename.Substring(0, filename.LastIndexOfAny({"\"c, "/"c}))
     End Function
     Friend Function GetDirectoryfromFilename(ByVal filename As String) As String
-        Return filename.Substring(0, filename.LastIndexOf("\"))
+        Return filename.Substring(0, filename.LastIndexOfAny({"\"c, "/"c}))
     End Function
     Friend Function GetFileOrDirectoryNameFromPath(ByVal path As String) As String
-        ' An empty string also equals Nothing; a path without a backslash comes back whole.
+        ' An empty string also equals Nothing; a path without a "\" or "/" comes back whole.
         If path = Nothing Then Return Nothing
-        Return path.Substring(path.LastIndexOf("\") + 1)
+        Return path.Substring(path.LastIndexOfAny({"\"c, "/"c}) + 1)
     End Function
 
     ' Beginning File Functions

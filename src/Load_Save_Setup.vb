@@ -271,7 +271,7 @@ LTEXTLoad:
                                     If Line(0) <> "COCKNAME3" Then Throw New Exception
                                     newCock.NameLine3 = Line(1)
 
-                                    .CB_Cocktail.Items.Add(newCock.Name_Complete)
+                                    .CB_Cocktail.Items.Add(newCock.Name)
 
                                     Line = objReader.ReadLine.Split(":")
                                     If Line(0) <> "BUTTON" Then Throw New Exception
@@ -620,7 +620,7 @@ LTEXTLoad:
 
 
         For LI As Integer = 1 To 26
-            CPG(LI).Sort(Function(p1, p2) p1.Name_Complete.CompareTo(p2.Name_Complete))
+            CPG(LI).Sort(Function(p1, p2) p1.Name.CompareTo(p2.Name))
         Next LI
 
         For L2 As Integer = 1 To 26
@@ -643,12 +643,12 @@ LTEXTLoad:
                     If ptCock <> PS_Pages Then
                         For BtnIndex As Integer = 0 To 11
                             ' Each sorted cocktail is mapped back to its index in TF.Cocks by
-                            ' Name_Complete. Two cocktails with the same complete name both
+                            ' Name. Two cocktails with the same complete name both
                             ' resolve to the first one, and that index is what
                             ' ShowGlassInstructions and ShowInstructions read.
                             For IndexGlobal As Integer = 0 To TF.Cocks.Count - 1
-                                If TF.Cocks(IndexGlobal).Name_Complete = CPG(L2)((ptCock - 1) * 12 + BtnIndex).Name_Complete Then
-                                    NewCockPage(BtnIndex) = TF.Cocks(IndexGlobal).Name_Complete
+                                If TF.Cocks(IndexGlobal).Name = CPG(L2)((ptCock - 1) * 12 + BtnIndex).Name Then
+                                    NewCockPage(BtnIndex) = TF.Cocks(IndexGlobal).Name
                                     NewCockPage.ButtonTouchMakro(BtnIndex) = TF.Cocks(IndexGlobal).Button
                                     NewCockPage.CocktailIndex(BtnIndex) = IndexGlobal
                                     Exit For 'any IndexGlobal
@@ -664,8 +664,8 @@ LTEXTLoad:
                     Else
                         For BtnIndex As Integer = ((PS_Pages - 1) * 12) To CPG(L2).Count - 1
                             For IndexGlobal As Integer = 0 To TF.Cocks.Count - 1
-                                If TF.Cocks(IndexGlobal).Name_Complete = CPG(L2)((ptCock - 1) * 12 + BtnIndex - ((PS_Pages - 1) * 12)).Name_Complete Then
-                                    NewCockPage(BtnIndex - ((PS_Pages - 1) * 12)) = TF.Cocks(IndexGlobal).Name_Complete
+                                If TF.Cocks(IndexGlobal).Name = CPG(L2)((ptCock - 1) * 12 + BtnIndex - ((PS_Pages - 1) * 12)).Name Then
+                                    NewCockPage(BtnIndex - ((PS_Pages - 1) * 12)) = TF.Cocks(IndexGlobal).Name
                                     NewCockPage.ButtonTouchMakro(BtnIndex - ((PS_Pages - 1) * 12)) = TF.Cocks(IndexGlobal).Button
                                     NewCockPage.CocktailIndex(BtnIndex - ((PS_Pages - 1) * 12)) = IndexGlobal
                                     Exit For 'any IndexGlobal
@@ -1502,7 +1502,7 @@ LTEXTLoad:
                 oWrite.WriteLine("#MK 4")
                 ' Cocktail readback spans four blocks, [3] to [6]. Each block sets #MK to the next
                 ' one, and [6] sets it back to 3.
-                oWrite.WriteLine("#SB " & CQuote & "C" & CQuote & "," & CQuote & Name & CQuote & "," & cock.Mixer & "," & CQuote & cock.Name_Complete & CQuote)
+                oWrite.WriteLine("#SB " & CQuote & "C" & CQuote & "," & CQuote & Name & CQuote & "," & cock.Mixer & "," & CQuote & cock.Name & CQuote)
                 oWrite.WriteLine("Touch: " & cock.Button & "[4]")
                 oWrite.WriteLine("#MK 5")
                 oWrite.WriteLine("#SB " & CQuote & cock.Glass & "|" & cock.GlassInstruction & CQuote)
@@ -2076,6 +2076,64 @@ LEndNowLOad:
         End With
     End Sub
 
+#End Region
+
+#Region "Menu Buttons and Lists"
+    ''' <summary>
+    ''' MenuButtons take the names and colours of ButtonNames_* and ButtonColors_*: singles at
+    ''' positions 1-10, duals 1-2 and the cocktail button 1.
+    ''' </summary>
+    Friend Sub Rebuild_MenuButtons()
+        TF.MenuButtons.Clear()
+        For Position As Integer = 1 To TF.ButtonNames_Singles.Count - 1
+            TF.MenuButtons.Add(New objMenuButton With {.Type = "SINGLE", .Position = Position, .Name = TF.ButtonNames_Singles(Position), .Color = TF.ButtonColors_Singles(Position)})
+        Next
+        For Position As Integer = 1 To TF.ButtonNames_Duals.Count - 1
+            TF.MenuButtons.Add(New objMenuButton With {.Type = "DUAL", .Position = Position, .Name = TF.ButtonNames_Duals(Position), .Color = TF.ButtonColors_Duals(Position)})
+        Next
+        TF.MenuButtons.Add(New objMenuButton With {.Type = "COCKTAIL", .Position = 1, .Name = TF.ButtonNames_Cocktail, .Color = TF.ButtonColors_Cocktail})
+    End Sub
+
+    ''' <summary>
+    ''' ButtonNames_* and ButtonColors_* take the names and colours of MenuButtons.
+    ''' </summary>
+    Friend Sub Rebuild_UI_ComboBoxes()
+        For Each MenuButton As objMenuButton In TF.MenuButtons
+            Select Case MenuButton.Type
+                Case "SINGLE"
+                    TF.ButtonNames_Singles(MenuButton.Position) = MenuButton.Name
+                    TF.ButtonColors_Singles(MenuButton.Position) = MenuButton.Color
+                Case "DUAL"
+                    TF.ButtonNames_Duals(MenuButton.Position) = MenuButton.Name
+                    TF.ButtonColors_Duals(MenuButton.Position) = MenuButton.Color
+                Case "COCKTAIL"
+                    TF.ButtonNames_Cocktail = MenuButton.Name
+                    TF.ButtonColors_Cocktail = MenuButton.Color
+            End Select
+        Next
+        Rebuild_Single_Boxes()
+        Rebuild_Dual_Boxes()
+    End Sub
+
+    Friend Sub Rebuild_Single_Boxes()
+        TF.DGV_Single_Type.Items.Clear()
+        TF.DGV_Single_Type.Items.AddRange(TF.ButtonNames_Singles.ToArray)
+        Rebuild_MenuButtons()
+    End Sub
+
+    Friend Sub Rebuild_Dual_Boxes()
+        TF.DGV_Dual_Type.Items.Clear()
+        TF.DGV_Dual_Type.Items.AddRange(TF.ButtonNames_Duals.ToArray)
+        Rebuild_MenuButtons()
+    End Sub
+
+    Friend Sub Rebuild_ButtonTableComboBox()
+        TF.CB_ButtonTables.Items.Clear()
+        For Each TableFile As String In Directory.GetFiles(TF.DIR_ButtonTable, "*.xml")
+            TF.CB_ButtonTables.Items.Add(RemoveExtension(GetFileOrDirectoryNameFromPath(TableFile)))
+        Next
+        TF.CB_ButtonTables.Text = TF.ButtonTable.Name
+    End Sub
 #End Region
 
 End Module

@@ -205,4 +205,128 @@ Partial Public Class TF
         End Try
     End Sub
 
+    Private Sub TF_Load(sender As Object, e As EventArgs) Handles Me.Load
+        ' Code page 1252 carries each Chr(0-255) to the wire as the byte of the same value.
+        SerialPort1.Encoding = System.Text.Encoding.GetEncoding(1252)
+        IO.Directory.CreateDirectory(DIR_Data)
+        MoveDirectoriesIfFirstBoot()
+        For Each Folder As String In {DIR_Setup, DIR_Glasses, DIR_ButtonTable, DIR_Backup}
+            IO.Directory.CreateDirectory(Folder)
+        Next
+
+        DGV_CocktailExtensions.AutoGenerateColumns = False
+        DGV_CocktailExtensions_Button.DataPropertyName = "Button"
+        DGV_CocktailExtensions_Name.DataPropertyName = "Name"
+        bsExtensions.DataSource = Extensions
+        DGV_CocktailExtensions.DataSource = bsExtensions
+        CB_Extension.ValueMember = "Button"
+        CB_Extension.DisplayMember = "Name"
+        CB_Extension.DataSource = Extensions
+
+        CB_Glass.Items.Add("**NONE**")
+        For Each GlassFile As String In IO.Directory.GetFiles(DIR_Glasses)
+            CB_Glass.Items.Add(RemoveExtension(GetFileOrDirectoryNameFromPath(GlassFile)))
+        Next
+        Rebuild_ButtonTableComboBox()
+
+        If IO.File.Exists(DefaultSetupFile) Then
+            LoadSetup(DefaultSetupFile)
+        Else
+            Initialize()
+            NewButtonTable()
+            CB_ButtonTables.Text = "DEFAULT"
+            BUTT_SaveButtTable_Click(Nothing, Nothing)
+            SaveSetup(DefaultSetupFile)
+            RefreshUI()
+        End If
+        DisableEvents = False
+    End Sub
+
+    ''' <summary>
+    ''' The empty setup: all 161 buttons free (indexed by button number), no items, only the
+    ''' "**NONE**" extension, and the default menu button names and colours.
+    ''' </summary>
+    Friend Sub Initialize()
+        Buttons.Clear()
+        For i As Integer = 0 To MAX_BUTTONS
+            Buttons.Add(New objButton)
+        Next
+        Singles.Clear()
+        Duals.Clear()
+        Cocks.Clear()
+        DGV_Single.Rows.Clear()
+        DGV_Dual.Rows.Clear()
+        CB_Cocktail.Items.Clear()
+        Extensions.Clear()
+        Extensions.Add(New objExtension With {.Name = "**NONE**", .Button = 0})
+
+        ButtonNames_Singles = New List(Of String) From {"**NONE**", "BOURBON", "BRANDY", "GIN", "LIQUEUR", "OTHER", "RUM", "SCOTCH", "TEQUILA", "VODKA", "WHISKEY"}
+        ButtonColors_Singles = New List(Of Integer) From {0, 3, 10, 4, 5, 6, 12, 13, 14, 2, 11}
+        ButtonNames_Duals = New List(Of String) From {"**NONE**", "JUICE", "MIXER"}
+        ButtonColors_Duals = New List(Of Integer) From {0, 7, 15}
+        ButtonNames_Cocktail = "COCKTAIL"
+        ButtonColors_Cocktail = 4
+        Rebuild_Single_Boxes()
+        Rebuild_Dual_Boxes()
+    End Sub
+
+    ''' <summary>
+    ''' Shows the lists again: the single and dual grids, the extensions and the cocktail page.
+    ''' </summary>
+    Friend Sub RefreshUI()
+        Dim CurrentDisableEvents As Boolean = DisableEvents
+        DisableEvents = True
+        DGV_Single.Rows.Clear()
+        For Each Item As objSingle In Singles
+            DGV_Single.Rows.Add(Item.Button, Item.Brand_Line1, Item.Brand_Line2, Item.Brand_Line3, Item.Type)
+        Next
+        DGV_Dual.Rows.Clear()
+        For Each Item As objDual In Duals
+            DGV_Dual.Rows.Add(Item.Button, Item.Syrup, Item.Brand_Line1, Item.Brand_Line2, Item.Brand_Line3, Item.Type)
+        Next
+        bsExtensions.ResetBindings(False)
+        DGV_CocktailExtensions_CellValueChanged(Nothing, Nothing)
+
+        Dim ShownCocktail As String = CB_Cocktail.Text
+        CB_Cocktail.Items.Clear()
+        For Each Cocktail As objCocktail In Cocks
+            CB_Cocktail.Items.Add(Cocktail.Name)
+        Next
+        CockPageEnable(Cocks.Count > 0)
+        If Cocks.Count > 0 Then
+            CB_Cocktail.SelectedIndex = Math.Max(0, CB_Cocktail.Items.IndexOf(ShownCocktail))
+            Cocks(FindCocktailByName()).ShowCocktail()
+            PrevButton = NUD_Button.Value
+        End If
+        DisableEvents = CurrentDisableEvents
+    End Sub
+
+    Friend Sub CockPageEnable(ByVal Enable As Boolean)
+        For Each Ctrl As Control In {CB_Cocktail, BUTT_RemoveCocktail, NUD_Button, CB_Extension, CB_Glass, TB_CockName1, TB_CockName2, TB_CockName3, TB_GlassInstruct, TB_ServingInstructions}
+            Ctrl.Enabled = Enable
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The index in Cocks of the cocktail that CB_Cocktail shows, or -1.
+    ''' </summary>
+    Friend Function FindCocktailByName() As Integer
+        Return Cocks.FindIndex(Function(Cocktail) Cocktail.Name = CB_Cocktail.Text)
+    End Function
+
+    ''' <summary>
+    ''' Rows 1-160 are the numbered buttons; rows 161-164 are PS1, PS2, PS3 and ROLL.
+    ''' </summary>
+    Private Sub BUTT_SaveButtTable_Click(sender As Object, e As EventArgs) Handles BUTT_SaveButtTable.Click
+        For Row As Integer = 0 To DGV_ButtonTable.RowCount - 1
+            Dim Item As objButtonTableItem = If(Row < MAX_BUTTONS, ButtonTable(Row + 1), {ButtonTable.PS1, ButtonTable.PS2, ButtonTable.PS3, ButtonTable.Roll}(Row - MAX_BUTTONS))
+            Item.Restricted = Not CBool(DGV_ButtonTable("DGV_ButtonTable_Use", Row).Value)
+            Item.Rolled = CBool(DGV_ButtonTable("DGV_ButtonTable_Roll", Row).Value)
+            Item.Address = CInt(DGV_ButtonTable("DGV_ButtonTable_Address", Row).Value)
+        Next
+        ButtonTable.Name = CB_ButtonTables.Text
+        SaveButtonTable(DIR_ButtonTable & "\" & ButtonTable.Name & ".xml")
+        RebuildButtonTable()
+    End Sub
+
 End Class

@@ -22,7 +22,7 @@ Public Class UD_ChangeButtonNumber
       If dualitem.Syrup = Number Then Return "DUAL-" & dualitem.ButtonName & " (SYRUP)"
     Next
     For Each cocktail As objCocktail In TF.Cocks
-      If cocktail.Button = Number Then Return "COCKTAIL-" & cocktail.CockName(False)
+      If cocktail.Button = Number Then Return "COCKTAIL-" & cocktail.Name(False)
     Next
     For Each extension In TF.Extensions
       If extension.Button = Number Then Return "EXTENSION-" & extension.Name
