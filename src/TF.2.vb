@@ -3,14 +3,14 @@ Option Explicit On
 Partial Public Class TF
     Inherits System.Windows.Forms.Form
 
-    Private Sub ChangeButtonNamesToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub ChangeButtonNamesToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles ChangeButtonNamesToolStripMenuItem.Click
         UI_ChangeButtonNames.ShowDialog()
     End Sub
-    Private Sub BUTT_AddExtension_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub BUTT_AddExtension_Click(sender As System.Object, e As System.EventArgs) Handles BUTT_AddExtension.Click
         Dim NewExtension As New objExtension
         NewExtension.AddNew()
     End Sub
-    Private Sub DGV_CocktailExtensions_CellValidating(sender As Object, e As System.Windows.Forms.DataGridViewCellValidatingEventArgs)
+    Private Sub DGV_CocktailExtensions_CellValidating(sender As Object, e As System.Windows.Forms.DataGridViewCellValidatingEventArgs) Handles DGV_CocktailExtensions.CellValidating
         With DGV_CocktailExtensions
             If .Columns(.CurrentCell.ColumnIndex).Name = "DGV_CocktailExtensions_Button" Then
                 ' PrevButton is set only by CellClick on the Button column, and 0 means no check
@@ -23,8 +23,10 @@ Partial Public Class TF
                         ' number or press ESC to revert.
                         e.Cancel = True
                     Else
-                        ' Clearing PrevButton means later validations of this cell pass until it
-                        ' is clicked again.
+                        ' The new number is taken and the old one freed. Clearing PrevButton means
+                        ' later validations of this cell pass until it is clicked again.
+                        Buttons.Item(PrevButton).Used = False
+                        Buttons.Item(e.FormattedValue).Used = True
                         PrevButton = 0
                     End If
                 End If
@@ -32,12 +34,12 @@ Partial Public Class TF
         End With
 
     End Sub
-    Private Sub DGV_CocktailExtensions_CellClick(sender As Object, e As DataGridViewCellEventArgs)
+    Private Sub DGV_CocktailExtensions_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles DGV_CocktailExtensions.CellClick
         With DGV_CocktailExtensions
             If .Columns(.CurrentCell.ColumnIndex).Name = "DGV_CocktailExtensions_Button" Then PrevButton = CInt(.Item("DGV_CocktailExtensions_Button", .CurrentCell.RowIndex).Value)
         End With
     End Sub
-    Private Sub DGV_CocktailExtensions_CellValueChanged(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub DGV_CocktailExtensions_CellValueChanged(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DGV_CocktailExtensions.CellValueChanged
         ' The previous flag is restored rather than set to False, so a caller that already
         ' suppressed events keeps that suppression.
         Dim CurrentDisableEvents As Boolean = DisableEvents
@@ -50,7 +52,7 @@ Partial Public Class TF
         CB_Extension.DataSource = Extensions
         DisableEvents = CurrentDisableEvents
     End Sub
-    Private Sub CB_Extension_SelectedIndexChanged(sender As Object, e As System.EventArgs)
+    Private Sub CB_Extension_SelectedIndexChanged(sender As Object, e As System.EventArgs) Handles CB_Extension.SelectedIndexChanged
         If DisableEvents Then Exit Sub
         ' A cocktail's Mixer holds the extension's button number, not its list position.
         Cocks(FindCocktailByName()).Mixer = CB_Extension.SelectedValue
@@ -58,7 +60,7 @@ Partial Public Class TF
     Private Sub TestToolStripMenuItem_Click_1(sender As System.Object, e As System.EventArgs)
         UD_ChangeButtonNumber.ShowDialog()
     End Sub
-    Private Sub BUTT_RemoveExtension_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub BUTT_RemoveExtension_Click(sender As System.Object, e As System.EventArgs) Handles BUTT_RemoveExtension.Click
         Dim CurrentValue As Integer
         ' With no row selected, CurrentRow is Nothing and reading it throws.
         Try
@@ -69,6 +71,8 @@ Partial Public Class TF
         End Try
         ' Button 0 is the "**NONE" entry that cocktails fall back to.
         If CurrentValue = 0 Then MessageBox.Show("Cannot Remove " & Chr(34) & "**NONE" & Chr(34) & " from extensions") : Exit Sub
+        ' Removing an entry moves CB_Extension, which must not write a mixer into the shown cocktail.
+        DisableEvents = True
         Dim Casualties As New List(Of objCocktail)
         For Each Cl As objCocktail In Cocks
             If Cl.Mixer = CurrentValue Then Casualties.Add(Cl)
@@ -80,14 +84,18 @@ Partial Public Class TF
             Next
             Warning &= vbNewLine & "Do you want to remove the extension? (Extension will be cleared from these cocktails)"
             If MsgBox(Warning, vbOKCancel, "Removing In-Use Extension") = vbOK Then
-                DGV_CocktailExtensions.Rows.Remove(DGV_CocktailExtensions.CurrentRow)
+                Extensions.RemoveAt(DGV_CocktailExtensions.CurrentRow.Index)
+                Buttons.Item(CurrentValue).Used = False
                 ' Setting Mixer to 0 points these cocktails at "**NONE".
                 For Each Cocktail In Casualties
                     Cocktail.Mixer = 0
                 Next
             End If
         Else
-            DGV_CocktailExtensions.Rows.Remove(DGV_CocktailExtensions.CurrentRow)
+            Extensions.RemoveAt(DGV_CocktailExtensions.CurrentRow.Index)
+            Buttons.Item(CurrentValue).Used = False
         End If
+        RefreshUI()
+        DisableEvents = False
     End Sub
 End Class

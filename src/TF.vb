@@ -329,4 +329,156 @@ Partial Public Class TF
         RebuildButtonTable()
     End Sub
 
+    Private Sub BUTT_Add_Single_Click(sender As Object, e As EventArgs) Handles BUTT_Add_Single.Click
+        Dim NewSingle As New objSingle
+        NewSingle.AddNew()
+        If NewSingle.Button > 0 Then Singles.Add(NewSingle)
+    End Sub
+
+    Private Sub BUTT_Add_Dual_Click(sender As Object, e As EventArgs) Handles BUTT_Add_Dual.Click
+        Dim NewDual As New objDual
+        NewDual.AddNew()
+        If NewDual.Button > 0 Then Duals.Add(NewDual)
+    End Sub
+
+    Private Sub BUTT_Remove_Single_Click(sender As Object, e As EventArgs) Handles BUTT_Remove_Single.Click
+        If DGV_Single.CurrentRow Is Nothing Then Exit Sub
+        Dim Button As Integer = DGV_Single.CurrentRow.Cells(0).Value
+        Singles.RemoveAll(Function(Item) Item.Button = Button)
+        Buttons(Button).Used = False
+        DGV_Single.Rows.Remove(DGV_Single.CurrentRow)
+    End Sub
+
+    Private Sub BUTT_Remove_Dual_Click(sender As Object, e As EventArgs) Handles BUTT_Remove_Dual.Click
+        If DGV_Dual.CurrentRow Is Nothing Then Exit Sub
+        Dim Button As Integer = DGV_Dual.CurrentRow.Cells(0).Value
+        Dim Syrup As Integer = DGV_Dual.CurrentRow.Cells(1).Value
+        Duals.RemoveAll(Function(Item) Item.Button = Button)
+        Buttons(Button).Used = False
+        Buttons(Syrup).Used = False
+        DGV_Dual.Rows.Remove(DGV_Dual.CurrentRow)
+    End Sub
+
+    ''' <summary>
+    ''' A typed button or syrup number must be free and unrestricted; then the item takes it and
+    ''' its old number is freed. Items are found by the row's button number, as the grid can be
+    ''' sorted.
+    ''' </summary>
+    Private Sub DGV_Items_CellValidating(sender As Object, e As DataGridViewCellValidatingEventArgs) Handles DGV_Single.CellValidating, DGV_Dual.CellValidating
+        If DisableEvents Then Exit Sub
+        Dim Grid As DataGridView = sender
+        Dim Column As String = Grid.Columns(e.ColumnIndex).Name
+        If Not {"DGV_Single_Button", "DGV_Dual_Button", "DGV_Dual_SyrupButton"}.Contains(Column) Then Exit Sub
+        Dim OldButton As Integer = Grid(e.ColumnIndex, e.RowIndex).Value
+        Dim NewButton As Integer = Val(e.FormattedValue)
+        If NewButton = OldButton Then Exit Sub
+        If NewButton < 1 OrElse NewButton > MAX_BUTTONS OrElse Buttons(NewButton).Used OrElse ButtonTable(NewButton).Restricted Then
+            MessageBox.Show("Button value already used or restricted. Change or press ESC to revert")
+            e.Cancel = True
+            Exit Sub
+        End If
+        Dim RowButton As Integer = Grid(0, e.RowIndex).Value
+        Select Case Column
+            Case "DGV_Single_Button"
+                Singles.Find(Function(Item) Item.Button = RowButton).Button = NewButton
+            Case "DGV_Dual_Button"
+                Duals.Find(Function(Item) Item.Button = RowButton).Button = NewButton
+            Case Else
+                Duals.Find(Function(Item) Item.Button = RowButton).Syrup = NewButton
+        End Select
+        Buttons(OldButton).Used = False
+        Buttons(NewButton).Used = True
+    End Sub
+
+    Private Sub DGV_Single_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles DGV_Single.CellValueChanged
+        If DisableEvents OrElse e.RowIndex < 0 Then Exit Sub
+        Dim Row As DataGridViewRow = DGV_Single.Rows(e.RowIndex)
+        With Singles.Find(Function(Item) Item.Button = CInt(Row.Cells(0).Value))
+            .Brand_Line1 = Row.Cells(1).FormattedValue
+            .Brand_Line2 = Row.Cells(2).FormattedValue
+            .Brand_Line3 = Row.Cells(3).FormattedValue
+            .Type = Row.Cells(4).FormattedValue
+        End With
+    End Sub
+
+    Private Sub DGV_Dual_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles DGV_Dual.CellValueChanged
+        If DisableEvents OrElse e.RowIndex < 0 Then Exit Sub
+        Dim Row As DataGridViewRow = DGV_Dual.Rows(e.RowIndex)
+        With Duals.Find(Function(Item) Item.Button = CInt(Row.Cells(0).Value))
+            .Brand_Line1 = Row.Cells(2).FormattedValue
+            .Brand_Line2 = Row.Cells(3).FormattedValue
+            .Brand_Line3 = Row.Cells(4).FormattedValue
+            .Type = Row.Cells(5).FormattedValue
+        End With
+    End Sub
+
+    Private Sub BUTT_AddCocktail_Click(sender As Object, e As EventArgs) Handles BUTT_AddCocktail.Click
+        For Button As Integer = 1 To MAX_BUTTONS
+            If Not (Buttons(Button).Used Or ButtonTable(Button).Restricted) Then
+                CockPageEnable(True)
+                Dim NewCocktail As New objCocktail
+                NewCocktail.AddNew(Button)
+                PrevButton = Button
+                Exit Sub
+            End If
+        Next
+        MessageBox.Show("Maximum number of buttons reached, can not add")
+    End Sub
+
+    ''' <summary>
+    ''' Shows the next cocktail in the list, or turns the page off when none is left.
+    ''' </summary>
+    Private Sub BUTT_RemoveCocktail_Click(sender As Object, e As EventArgs) Handles BUTT_RemoveCocktail.Click
+        Dim Index As Integer = CB_Cocktail.SelectedIndex
+        Dim Cocktail As Integer = FindCocktailByName()
+        If Cocktail < 0 Then Exit Sub
+        Buttons(Cocks(Cocktail).Button).Used = False
+        Cocks.RemoveAt(Cocktail)
+        CB_Cocktail.Items.RemoveAt(Index)
+        If CB_Cocktail.Items.Count = 0 Then
+            CockPageEnable(False)
+        Else
+            CB_Cocktail.SelectedIndex = Math.Min(Index, CB_Cocktail.Items.Count - 1)
+        End If
+    End Sub
+
+    Private Sub CB_Cocktail_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CB_Cocktail.SelectedIndexChanged
+        If DisableEvents OrElse CB_Cocktail.SelectedIndex < 0 Then Exit Sub
+        Dim Cocktail As objCocktail = Cocks(FindCocktailByName())
+        Cocktail.ShowCocktail()
+        PrevButton = Cocktail.Button
+    End Sub
+
+    Private Sub TB_CockName_Leave(sender As Object, e As EventArgs) Handles TB_CockName1.Leave, TB_CockName2.Leave, TB_CockName3.Leave
+        If DisableEvents Then Exit Sub
+        Cocks(FindCocktailByName()).UpdateName()
+    End Sub
+
+    ''' <summary>
+    ''' ChangeButton sets NUD_Button itself, so events stay off while it runs.
+    ''' </summary>
+    Private Sub NUD_Button_ValueChanged(sender As Object, e As EventArgs) Handles NUD_Button.ValueChanged
+        If DisableEvents Then Exit Sub
+        DisableEvents = True
+        Cocks(FindCocktailByName()).ChangeButton()
+        DisableEvents = False
+    End Sub
+
+    Private Sub CocktailDetails_Changed(sender As Object, e As EventArgs) Handles CB_Glass.SelectedIndexChanged, TB_GlassInstruct.TextChanged, TB_ServingInstructions.TextChanged
+        If DisableEvents Then Exit Sub
+        With Cocks(FindCocktailByName())
+            .Glass = CB_Glass.Text
+            .GlassInstruction = TB_GlassInstruct.Text
+            Dim Lines() As String = TB_ServingInstructions.Lines
+            For Line As Integer = 1 To 5
+                .ServingInstructions(Line) = If(Line <= Lines.Length, Lines(Line - 1), "")
+            Next
+        End With
+    End Sub
+
+    Private Sub CB_ButtonTables_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CB_ButtonTables.SelectedIndexChanged
+        If DisableEvents Then Exit Sub
+        LoadButtonTable(DIR_ButtonTable & "\" & CB_ButtonTables.SelectedItem & ".xml")
+    End Sub
+
 End Class
