@@ -481,4 +481,49 @@ Partial Public Class TF
         LoadButtonTable(DIR_ButtonTable & "\" & CB_ButtonTables.SelectedItem & ".xml")
     End Sub
 
+    Private Sub LoadSetupToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LoadSetupToolStripMenuItem.Click
+        Dim Dialog As New OpenFileDialog With {.InitialDirectory = DIR_Setup, .Filter = "Setup Files (*.xml;*.txt)|*.xml;*.txt"}
+        If Dialog.ShowDialog() <> DialogResult.OK Then Exit Sub
+        LoadSetup(Dialog.FileName)
+        RefreshUI()
+    End Sub
+
+    Private Sub SaveSetupToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SaveSetupToolStripMenuItem.Click
+        Dim Dialog As New SaveFileDialog With {.InitialDirectory = DIR_Setup, .Filter = "Setup Files (*.xml)|*.xml", .DefaultExt = "xml"}
+        If Dialog.ShowDialog() = DialogResult.OK Then SaveSetup(Dialog.FileName)
+    End Sub
+
+    Private Sub ClearSetupToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ClearSetupToolStripMenuItem.Click
+        If MsgBox("Clear all items of the setup?", vbOKCancel, "Clear Setup") <> vbOK Then Exit Sub
+        DisableEvents = True
+        Initialize()
+        RefreshUI()
+        DisableEvents = False
+    End Sub
+
+    Private Sub ImportNewGlassToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ImportNewGlassToolStripMenuItem.Click
+        Dim Dialog As New OpenFileDialog With {.Filter = "Glass Images (*.bmp;*.jpg;*.png;*.gif)|*.bmp;*.jpg;*.png;*.gif"}
+        If Dialog.ShowDialog() <> DialogResult.OK Then Exit Sub
+        Dim GlassFile As String = GetFileOrDirectoryNameFromPath(Dialog.FileName)
+        IO.File.Copy(Dialog.FileName, DIR_Glasses & "\" & GlassFile, True)
+        If Not CB_Glass.Items.Contains(RemoveExtension(GlassFile)) Then CB_Glass.Items.Add(RemoveExtension(GlassFile))
+    End Sub
+
+    Private Sub ImportNewButtonTableToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ImportNewButtonTableToolStripMenuItem.Click
+        Dim Dialog As New OpenFileDialog With {.Filter = "Button Tables (*.xml;*.txt)|*.xml;*.txt"}
+        If Dialog.ShowDialog() <> DialogResult.OK Then Exit Sub
+        If LoadButtonTable(Dialog.FileName) Then SaveButtonTable(DIR_ButtonTable & "\" & ButtonTable.Name & ".xml")
+    End Sub
+
+    Private Sub InstructionsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles InstructionsToolStripMenuItem.Click
+        MessageBox.Show("Single, Dual (w/Syrup), Cocktails and Cocktail Extensions: add, edit and remove the items on the tower's buttons." & vbNewLine &
+                        "Button Table: choose a table, edit Use, Roll and Address, and Save it." & vbNewLine &
+                        "Setup: load, save or clear a setup, change the menu button names and colors, import glasses and button tables, and download a setup from or write it to the LCD." & vbNewLine &
+                        "Comm: find the LCD's port (tower key in ""program"" position, screen showing ""STATION OFF"").", "Instructions")
+    End Sub
+
+    Private Sub AboutDorsaLorToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AboutDorsaLorToolStripMenuItem.Click
+        MessageBox.Show("DorsaLor" & vbNewLine & "Version " & SoftwareVersion, "About DorsaLor")
+    End Sub
+
 End Class

@@ -54,4 +54,14 @@ Friend Module Program
         Dim Field = Dialog.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         Return If(Field Is Nothing, Dialog.Text, CStr(Field.GetValue(Dialog)))
     End Function
+    ''' <summary>
+    ''' Answers a file dialog with FileName and closes any other window.
+    ''' </summary>
+    Friend Function ChooseFile(ByVal FileName As String) As Action(Of Form)
+        Return Sub(Dialog)
+                   If Dialog.GetType.Name <> "DialogForm" Then Dialog.Close() : Exit Sub
+                   Dialog.Controls.OfType(Of ComboBox).Last(Function(Box) Box.GetType Is GetType(ComboBox)).Text = FileName
+                   CType(Dialog.AcceptButton, Button).PerformClick()
+               End Sub
+    End Function
 End Module
