@@ -12,6 +12,8 @@ Public Class Data_Transfer_Screen
         ' Enabled only while filling; disabled afterwards so steps cannot be selected or edited.
         Steps.Enabled = True
         Steps.Rows.Clear()
+        ' Row 0 holds the count; under Mono a value set on the grid's new row is lost.
+        Steps.Rows.Add()
         Array.Clear(MaxArr, 0, UBound(MaxArr))
         DownloadLabel.Text = "Uploading Button Data"
         MaxArr(0) = MaxLines

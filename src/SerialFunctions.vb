@@ -138,7 +138,8 @@ Module SerialFunctions
         Dim test() As Byte = {&H12, &H1, &H53, &H66}
         For i As Integer = 1 To 3
             If ReadySerialPort(COMport) Then
-                TF.SerialPort1.ReadExisting()
+                ' Under Mono, ReadExisting waits for a byte when none is there.
+                If TF.SerialPort1.BytesToRead > 0 Then TF.SerialPort1.ReadExisting()
                 Threading.Thread.Sleep(50)
                 WriteByteArraytoSerialPort(test)
                 If SerialCheckSuccess Then
@@ -518,8 +519,9 @@ Module SerialFunctions
             If Not ByteArrayToSmallProtokol_DC2({&H53}) Then Return New Byte(0) {}
             Dim temp2() As Byte = ReadSmallProtokolString()
 
+            ' The second block continues after the first 100 codes.
             For x As Integer = 0 To UBound(temp2)
-                out(UBound(temp)) = temp(x)
+                out(UBound(temp) + x) = temp2(x)
             Next
         End If
 

@@ -526,4 +526,58 @@ Partial Public Class TF
         MessageBox.Show("DorsaLor" & vbNewLine & "Version " & SoftwareVersion, "About DorsaLor")
     End Sub
 
+    Private Sub CommToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CommToolStripMenuItem.Click
+        WF_Comm_Menu.ShowDialog()
+    End Sub
+
+    Private Sub WritekmcToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles WritekmcToolStripMenuItem.Click
+        If Not ReadySerialPort() Then
+            MessageBox.Show("Serial error. Check that unit is on and cable connected")
+            Exit Sub
+        End If
+        CompileKMC(DIR_Data & "\LCD Tower.kmc")
+    End Sub
+
+    ''' <summary>
+    ''' Reads the setup back from the LCD: the category names and colours, then each item on the
+    ''' screen from page 3, with the button table the screen's version names.
+    ''' </summary>
+    Private Sub DownloadSetupFromLCDToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DownloadSetupFromLCDToolStripMenuItem.Click
+        Dim Version() As String = TS_GetVersionAndButtonTable()
+        If Version(0) = "" Then
+            MessageBox.Show("No LCD screen found")
+            Exit Sub
+        End If
+        ScreenUploadVersion = Val(Version(0))
+        DisableEvents = True
+        Initialize()
+        Try
+            ReadFromScreen_CategoryNames()
+            ReadFromScreen_CategoryColors()
+            Rebuild_Single_Boxes()
+            Rebuild_Dual_Boxes()
+            ' No items come back as the single code 0.
+            Dim Items() As Byte = ReadFromScreen_ItemsOnScreen().Where(Function(Code) Code > 0).ToArray
+            WF_DownloadProgress.Init(Items.Length)
+            TS_SetPage(3)
+            For Each Item As Byte In Items
+                ReadFromScreen_GetItem(Item)
+                WF_DownloadProgress.AddOne()
+            Next
+        Catch
+            MessageBox.Show("Error reading the setup from the LCD")
+        End Try
+        For Each Dual As objDual In Duals
+            Buttons(Dual.Button).Used = True
+            Buttons(Dual.Syrup).Used = True
+        Next
+        For Each Cocktail As objCocktail In Cocks
+            Buttons(Cocktail.Button).Used = True
+        Next
+        If IO.File.Exists(DIR_ButtonTable & "\" & Version(1) & ".xml") Then LoadButtonTable(DIR_ButtonTable & "\" & Version(1) & ".xml")
+        RefreshUI()
+        WF_DownloadProgress.Close()
+        DisableEvents = False
+    End Sub
+
 End Class

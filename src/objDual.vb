@@ -98,8 +98,8 @@ Public Class objDual
 
         Dim nrow As DataGridViewRow
         ' Up to 1.33 the record is: byte 0 a type letter, byte 1 the syrup button, name from byte
-        ' 2. Later records hold the syrup in byte 10, an 8-character type in bytes 1-8 and the
-        ' name from byte 11.
+        ' 2. Later records hold an 8-character type in bytes 1-8, the syrup in byte 9 and the name
+        ' from byte 10, as CompileKMC writes them.
         Select Case TF.ScreenUploadVersion
             Case 0 To 1.33
                 Select Case Chr(barr(0))
@@ -120,7 +120,7 @@ Public Class objDual
                 Next
 
             Case Else
-                Me.Syrup = barr(10)
+                Me.Syrup = barr(9)
                 Me.Type = ""
                 Dim i As Integer
                 For i = 1 To 8
@@ -128,7 +128,7 @@ Public Class objDual
                 Next
                 Me.Type = Me.Type.Trim
 
-                For i = 11 To UBound(barr)
+                For i = 10 To UBound(barr)
                     tempname = tempname & Chr(barr(i))
                 Next
         End Select

@@ -22,8 +22,9 @@ Friend Module Program
     End Function
 
     ''' <summary>
-    ''' Runs Work; each modal window it opens is handed to Answer (the default closes it). Returns
-    ''' the texts of the windows that opened.
+    ''' Runs Work; each modal window it opens is handed to Answer (the default closes it), after
+    ''' the timer's tick, so that windows the answer opens are answered too. Returns the texts of
+    ''' the windows that opened.
     ''' </summary>
     Friend Function Answering(ByVal Work As Action, Optional ByVal Answer As Action(Of Form) = Nothing) As List(Of String)
         Dim Seen As New List(Of String)
@@ -34,7 +35,7 @@ Friend Module Program
                                       If Dialog.Modal AndAlso Dialog.Visible AndAlso Not Handled.Contains(Dialog) Then
                                           Handled.Add(Dialog)
                                           Seen.Add(MessageText(Dialog))
-                                          If Answer Is Nothing Then Dialog.Close() Else Answer(Dialog)
+                                          If Answer Is Nothing Then Dialog.Close() Else Dialog.BeginInvoke(Answer, Dialog)
                                       End If
                                   Next
                               End Sub
