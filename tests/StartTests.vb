@@ -22,4 +22,16 @@ Public Class StartTests
         Assert.Equal("**NONE**", Main.CB_Glass.Items(0))
         Assert.Equal("**NONE**", Main.Extensions.Single.Name)
     End Sub
+
+    <Fact>
+    Public Sub FirstStartMovesOldFoldersBesideTheProgram()
+        Dim OldGlasses As String = Path.Combine(Application.StartupPath, "Glasses")
+        Directory.CreateDirectory(OldGlasses)
+        File.WriteAllText(Path.Combine(OldGlasses, "FLUTE.png"), "")
+        Dim Main As TF = Nothing
+        Assert.Empty(Answering(Sub() Main = Start()))
+        Assert.False(Directory.Exists(OldGlasses))
+        Assert.True(File.Exists(Main.DIR_Glasses & "/FLUTE.png"))
+        Assert.Contains("FLUTE", Main.CB_Glass.Items.Cast(Of String))
+    End Sub
 End Class
