@@ -815,7 +815,7 @@ LTEXTLoad:
             Dim Glass_Directory As New DirectoryInfo(My.Forms.TF.DIR_Glasses)
             Dim gLassFiles() As FileInfo = Glass_Directory.GetFiles()
             For Each gFile As FileInfo In gLassFiles
-                Dim gName As String = gFile.ToString
+                Dim gName As String = gFile.Name
                 oWrite.WriteLine("Picture: " & iGlass & "<" & gName & ">")
                 oWrite.WriteLine(RemoveExtension(gName) & " = " & iGlass)
                 iGlass = iGlass + 1

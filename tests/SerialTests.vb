@@ -45,7 +45,10 @@ Public Class SerialTests
 
     <Fact>
     Public Sub SetupWrittenToTheLcdDownloadsBackWhole()
-        Dim Main As TF = Start()
+        Dim Folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Directory.CreateDirectory(Path.Combine(Folder, "Glasses"))
+        File.WriteAllText(Path.Combine(Folder, "Glasses", "HIGHBALL.bmp"), "")
+        Dim Main As TF = Start(Folder)
         Main.BUTT_Add_Single.PerformClick()
         Main.BUTT_Add_Single.PerformClick()
         Main.DGV_Single("DGV_Single_Brand_2", 1).Value = "WELL"
@@ -61,6 +64,8 @@ Public Class SerialTests
         Main.TB_CockName2.Text = "SOUR"
         Main.TB_CockName2.Focus()
         Main.TB_CockName1.Focus()
+        Main.CB_Glass.Focus()
+        Main.CB_Glass.SelectedItem = "HIGHBALL"
         Main.TB_GlassInstruct.Text = "ROCKS"
         Main.TB_ServingInstructions.Lines = {"SHAKE", "", "STRAIN"}
         Main.CB_Extension.SelectedValue = 5
@@ -72,6 +77,10 @@ Public Class SerialTests
         Assert.Empty(WriteClearAndDownload(Main))
         Assert.Equal(Before.Replace(",5,", ","), Describe(Main))
         Assert.True(File.Exists(Main.DIR_Data & "/LCD Tower.df"))
+        Dim Script() As String = File.ReadAllLines(Main.DIR_Data & "/LCD Tower.kmc")
+        Assert.Contains("Picture: 2<HIGHBALL.bmp>", Script)
+        Assert.Contains("HIGHBALL = 2", Script)
+        Assert.Contains("#UI 145,15,HIGHBALL", Script)
         Assert.Equal("COCKT-6|SOUR", Main.CB_Cocktail.Text)
     End Sub
 
