@@ -14,7 +14,7 @@ Public Class Data_Transfer_Screen
         Steps.Rows.Clear()
         ' Row 0 holds the count; under Mono a value set on the grid's new row is lost.
         Steps.Rows.Add()
-        Array.Clear(MaxArr, 0, UBound(MaxArr))
+        Array.Clear(MaxArr, 0, MaxArr.Length)
         DownloadLabel.Text = "Uploading Button Data"
         MaxArr(0) = MaxLines
         Steps.Item(0, 0).Value = "Lines Written: 0/" & MaxArr(0)

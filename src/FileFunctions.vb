@@ -42,12 +42,12 @@ Module FileFunctions
             Dim Files() As String = IO.Directory.GetFiles(SourceDirectory)
             For i = 0 To UBound(Files)
                 Dim FileName As String = Files(i).Substring(Files(i).LastIndexOf("\") + 1)
-                ' File.Copy does not overwrite: an existing target throws and the catch skips all
-                ' later files.
+                ' File.Copy does not overwrite: an existing target throws, the later files are not
+                ' copied, and the exception goes on to the caller.
                 IO.File.Copy(Files(i), DestinationDirectory & "\" & Files(i).Substring(Files(i).LastIndexOf("\") + 1))
             Next
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
     Friend Sub CommonDocumentsFolderSetPermissions(ByVal foldername As String)
@@ -56,8 +56,8 @@ Module FileFunctions
         Dim UserName As String = "Everyone"
         Dim dirinfo As New System.IO.DirectoryInfo(Directory)
         Dim dirsecurity As New System.Security.AccessControl.DirectorySecurity
-        ' With no inheritance flags the rule covers only the folder, not its contents.
-        dirsecurity.AddAccessRule(New Security.AccessControl.FileSystemAccessRule(UserName, Security.AccessControl.FileSystemRights.FullControl, Security.AccessControl.AccessControlType.Allow))
+        ' The inheritance flags carry the rule to the folder's files and subfolders.
+        dirsecurity.AddAccessRule(New Security.AccessControl.FileSystemAccessRule(UserName, Security.AccessControl.FileSystemRights.FullControl, Security.AccessControl.InheritanceFlags.ContainerInherit Or Security.AccessControl.InheritanceFlags.ObjectInherit, Security.AccessControl.PropagationFlags.None, Security.AccessControl.AccessControlType.Allow))
         dirinfo.SetAccessControl(dirsecurity)
     End Sub
     Friend Function CreateOrOverwriteTextFile(ByVal filename As String)
@@ -72,7 +72,7 @@ Module FileFunctions
         Return IO.File.CreateText(filename)
     End Function
     Friend Function RemoveIllegalCharsfromFilename(ByVal filename As String)
-        Dim ChararrayToRemove() As String = {"<", ">", ":", "/", "\", "|", "?", "*"}
+        Dim ChararrayToRemove() As String = {"<", ">", ":", Chr(34), "/", "\", "|", "?", "*"}
         For i = 0 To UBound(ChararrayToRemove)
             filename = filename.Replace(ChararrayToRemove(i), Nothing)
         Next

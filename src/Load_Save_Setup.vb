@@ -1521,13 +1521,14 @@ LTEXTLoad:
             FTCompile.StartInfo.FileName = GetDirectoryfromFilename(Application.ExecutablePath) & "\ELECTRONIC ASSEMBLY LCD Tools\ediptftcomp.exe"
             FTCompile.StartInfo.Arguments = CQuote & filename & CQuote
             ' The quoted filename reaches the compiler as one argument even with spaces in the
-            ' path. WaitForExit blocks the calling thread until the compiler ends.
+            ' path. WaitForExit blocks the calling thread until the compiler ends, so any exit
+            ' code but 0 is a failed compile, and no .df is sent.
             FTCompile.Start()
             FTCompile.WaitForExit()
             Dim iExitCode As Integer = FTCompile.ExitCode
-            If iExitCode > 0 And Not FTCompile.HasExited Then
+            If iExitCode <> 0 Then
                 'Compile Failed
-                FTCompile.Kill()
+                MessageBox.Show("Compile failed")
             Else
                 ' The compiler writes the .df beside the script with the same base name, and that
                 ' file is streamed to the tower.
@@ -1654,7 +1655,7 @@ LTEXTLoad:
         ffstream.Close()
         Dim aSendBytes(DFNumBytes - 1) As Byte
 
-        Data_Transfer_Screen.ShowInitialScreen_TS_Update((UBound(fileBytes) / DFNumBytes) + 1)
+        Data_Transfer_Screen.ShowInitialScreen_TS_Update((UBound(fileBytes) \ DFNumBytes) + 1)
 
 
         Dim iIndex As Integer = 0

@@ -617,11 +617,11 @@ Module SerialFunctions
         If Not ByteArrayToSmallProtokol_DC2({&H53}) Then Throw New Exception
         temp = ReadSmallProtokolString()
 
-        If temp(0) = 0 Then Throw New Exception
+        If temp.Length < 13 Then Throw New Exception
 
 
         ' Colours are one byte each: bytes 0 to 9 for singles, 10 and 11 for duals, and 12 for the
-        ' cocktail. The reply therefore needs at least 13 bytes.
+        ' cocktail. The reply therefore needs at least 13 bytes, and a colour may be 0.
         For x As Integer = 1 To 10
             TF.ButtonColors_Singles(x) = CInt(temp(x - 1))
         Next

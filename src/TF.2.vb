@@ -13,7 +13,7 @@ Partial Public Class TF
     Private Sub DGV_CocktailExtensions_CellValidating(sender As Object, e As System.Windows.Forms.DataGridViewCellValidatingEventArgs) Handles DGV_CocktailExtensions.CellValidating
         With DGV_CocktailExtensions
             If .Columns(.CurrentCell.ColumnIndex).Name = "DGV_CocktailExtensions_Button" Then
-                ' PrevButton is set only by CellClick on the Button column, and 0 means no check
+                ' PrevButton is set when a Button cell is entered or clicked, and 0 means no check
                 ' is pending. An unchanged value is accepted without a lookup.
                 If PrevButton <> 0 AndAlso e.FormattedValue <> PrevButton Then
                     ' The typed button number is used directly as the index into Buttons.
@@ -34,7 +34,7 @@ Partial Public Class TF
         End With
 
     End Sub
-    Private Sub DGV_CocktailExtensions_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles DGV_CocktailExtensions.CellClick
+    Private Sub DGV_CocktailExtensions_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles DGV_CocktailExtensions.CellClick, DGV_CocktailExtensions.CellEnter
         With DGV_CocktailExtensions
             If .Columns(.CurrentCell.ColumnIndex).Name = "DGV_CocktailExtensions_Button" Then PrevButton = CInt(.Item("DGV_CocktailExtensions_Button", .CurrentCell.RowIndex).Value)
         End With

@@ -114,8 +114,8 @@ Module XML_Tools
         End With
         With TF
             Try
-                ' Only the success path below resets DisableEvents and calls RefreshUI. Every
-                ' Return False inside this block skips both.
+                ' The Finally below resets DisableEvents and calls RefreshUI, also after a
+                ' Return False.
                 .DisableEvents = True
                 Dim AddressConflict As Boolean = False
                 Dim GoodToLoadCocktailsAndExtensions As Boolean = True
@@ -213,14 +213,17 @@ Module XML_Tools
                         If LoadButtonTable(filename, "") = False Then Return False
                         SaveButtonTable(BTFile, Nothing)
                     End If
-                Catch
+                Catch ex As Exception
+                    MessageBox.Show("Error loading setup file" & vbNewLine & ex.Message)
                     Return False
                 End Try
-            Catch
+            Catch ex As Exception
+                MessageBox.Show("Error loading setup file" & vbNewLine & ex.Message)
                 Return False
+            Finally
+                .RefreshUI()
+                .DisableEvents = False
             End Try
-            .RefreshUI()
-            .DisableEvents = False
         End With
         Return True
     End Function

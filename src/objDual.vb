@@ -58,11 +58,11 @@ Public Class objDual
                         TF.Buttons(x).Used = True
                         Button = i
                         syrup = x
-                        ' The brand lines are set through their fields, so ButtonName is not
-                        ' rebuilt here.
+                        ' The last brand line is set through its property, which builds
+                        ' ButtonName from all three.
                         o_brand_line_1 = "DUAL-" & i
                         o_brand_line_2 = ""
-                        o_brand_line_3 = ""
+                        Me.Brand_Line3 = ""
                         Me.Type = "**NONE**"
                         'Now make Background datagridview row
                         Dim nrow As New DataGridViewRow()

@@ -139,7 +139,6 @@ Public Class EditingTests
         Main.CB_Extension.SelectedValue = 1
 
         Main.DGV_CocktailExtensions.CurrentCell = Main.DGV_CocktailExtensions(0, 1)
-        Main.PrevButton = 1
         Assert.Equal({"Button value already used. Change or press ESC to revert"}, TypeInto(Main.DGV_CocktailExtensions, "DGV_CocktailExtensions_Button", 1, "2"))
         Main.DGV_CocktailExtensions.CancelEdit()
         Assert.Equal(1, Main.Extensions(1).Button)

@@ -70,7 +70,10 @@ Public Class SerialTests
         Main.TB_ServingInstructions.Lines = {"SHAKE", "", "STRAIN"}
         Main.CB_Extension.SelectedValue = 5
         Main.MenuButtons(0).Name = "CIDER"
+        Main.MenuButtons(0).Color = 0
         Main.MenuButtons(11).Color = 21
+        Main.TC_Main.SelectedTab = Main.TabPage2
+        Main.BUTT_Add_Dual.PerformClick()
         Rebuild_UI_ComboBoxes()
         Dim Before As String = Describe(Main)
 
@@ -82,6 +85,16 @@ Public Class SerialTests
         Assert.Contains("HIGHBALL = 2", Script)
         Assert.Contains("#UI 145,15,HIGHBALL", Script)
         Assert.Equal("COCKT-6|SOUR", Main.CB_Cocktail.Text)
+        Assert.Equal("DUAL-7", Main.Duals(1).ButtonName)
+    End Sub
+
+    <Fact>
+    Public Sub WriteStopsWhenTheCompilerFails()
+        Dim Main As TF = Start()
+        Main.COMport = TowerPort
+        ' The .df links into a missing folder, so the compiler can't write it.
+        Process.Start("ln", "-s /missing/df """ & Main.DIR_Data & "/LCD Tower.df""").WaitForExit()
+        Assert.Equal({"Compile failed"}, Answering(Sub() Main.WritekmcToolStripMenuItem.PerformClick()))
     End Sub
 
     <Fact>

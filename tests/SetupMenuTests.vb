@@ -100,10 +100,16 @@ Public Class SetupMenuTests
     End Sub
 
     <Fact>
-    Public Sub LoadSetupRefusesAWrongTypeAndAMissingFile()
+    Public Sub LoadSetupRefusesAWrongTypeAMissingAndABrokenFile()
         Dim Main As TF = Start()
         Assert.Equal({"Wrong File Type"}, Answering(Sub() Assert.False(LoadSetup("/tmp/setup.doc"))))
         Assert.Equal({"Empty file or file does not exist"}, Answering(Sub() Assert.False(LoadSetup("/tmp/missing.xml"))))
+        Dim Broken As String = Path.Combine(NewFolder(), "Broken.xml")
+        File.WriteAllText(Broken, "<setupfile>")
+        Assert.StartsWith("Error loading setup file", Answering(Sub() Assert.False(LoadSetup(Broken))).Single)
+        Main.BUTT_Add_Single.PerformClick()
+        Main.DGV_Single("DGV_Single_Type", 0).Value = "GIN"
+        Assert.Equal("GIN", Main.Singles(0).Type)
     End Sub
 
     <Fact>
