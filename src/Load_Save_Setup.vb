@@ -793,7 +793,7 @@ LTEXTLoad:
             End If
 
             'WRITE FILE START!!!!!!!!!!!!!!!!!!!!!
-            oWrite.WriteLine("eDIPTFT43-A " & CQuote & "LCD Tower v1.42.6-" & My.Forms.TF.ButtonTable.Name & CQuote & " " & ";Projectname")
+            oWrite.WriteLine("eDIPTFT43-A " & CQuote & "LCD Tower v" & TF.SoftwareVersion & "-" & My.Forms.TF.ButtonTable.Name & CQuote & " " & ";Projectname")
 
             oWrite.WriteLine("include <" & Application.StartupPath & "\default_constant.kmi>")
             oWrite.WriteLine("LogFontWidth:   0")
@@ -1739,7 +1739,7 @@ LTEXTLoad:
             Try
                 .DGV_ButtonTable.Rows.Clear()
                 Dim iButtonTable As objButtonTable = My.Forms.TF.ButtonTable
-                For iIndex As Integer = 1 To 160
+                For iIndex As Integer = 1 To TF.MAX_BUTTONS
                     Dim newRow As New Windows.Forms.DataGridViewRow
                     newRow.CreateCells(.DGV_ButtonTable)
                     ' The Use column is the inverse of Restricted.
@@ -1788,7 +1788,7 @@ LTEXTLoad:
             xWrite.WriteStartElement("buttontable")
             xWrite.WriteElementString("name", TF.ButtonTable.Name)
 
-            For iIndex = 1 To 160
+            For iIndex = 1 To TF.MAX_BUTTONS
                 XML_AddButtonTableButton(xWrite, .ButtonTable(iIndex))
             Next
 

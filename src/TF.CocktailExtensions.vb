@@ -70,7 +70,7 @@ Partial Public Class TF
             Exit Sub
         End Try
         ' Button 0 is the "**NONE" entry that cocktails fall back to.
-        If CurrentValue = 0 Then MessageBox.Show("Cannot Remove " & Chr(34) & "**NONE" & Chr(34) & " from extensions") : Exit Sub
+        If CurrentValue = 0 Then MessageBox.Show("Cannot Remove " & CQuote & "**NONE" & CQuote & " from extensions") : Exit Sub
         ' Removing an entry moves CB_Extension, which must not write a mixer into the shown cocktail.
         ' The entry is removed from Extensions: under Mono, Rows.Remove leaves the bound list as it is.
         DisableEvents = True

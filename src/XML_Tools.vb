@@ -25,7 +25,7 @@ Module XML_Tools
         xWrite.WriteComment("Zenrebex Touchscreen Tower Setup")
         ' The root element stays open here. XML_Close ends it.
         xWrite.WriteStartElement("setupfile")
-        xWrite.WriteElementString("softwareversion", "1.42.6")
+        xWrite.WriteElementString("softwareversion", TF.SoftwareVersion)
         ' CStr(Date.Now) formats the time with the current culture, so the text differs between
         ' machines.
         xWrite.WriteElementString("time", CStr(Date.Now))

@@ -3,7 +3,7 @@ Public Class objButtonTable
     ''' <summary>
     ''' Index 0 is never filled, so entries are addressed 1 to 160 by button number.
     ''' </summary>
-    Private _Items(0 To 160) As objButtonTableItem
+    Private _Items(0 To TF.MAX_BUTTONS) As objButtonTableItem
 
     Public Property Name As String
     Public Property PS1 As objButtonTableItem
@@ -21,7 +21,7 @@ Public Class objButtonTable
     End Property
 
     Public Sub New()
-        For i = 1 To 160
+        For i = 1 To TF.MAX_BUTTONS
             _Items(i) = New objButtonTableItem
             ' i is passed as text, which the setter accepts as a number from 1 to 160.
             _Items(i).CLCS_Item = i

@@ -21,7 +21,7 @@ Public Class objButtonTableItem
                 Case Else
                     Try
                         Dim newitemnum = CInt(value)
-                        If newitemnum <= 0 OrElse newitemnum > 160 Then
+                        If newitemnum <= 0 OrElse newitemnum > TF.MAX_BUTTONS Then
                             Throw New Exception
                         End If
                         ' Stored as the number's text, e.g. " 007" is kept as "7".

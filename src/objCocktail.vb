@@ -149,9 +149,9 @@ Public Class objCocktail
         'change cocktail name textbox entry
         With My.Forms.TF
             'check out of range button assignment
-            If .NUD_Button.Value > 160 OrElse .NUD_Button.Value < 0 Then
+            If .NUD_Button.Value > TF.MAX_BUTTONS OrElse .NUD_Button.Value < 0 Then
                 ' Puts back the previous button and makes no change.
-                MessageBox.Show("Item number requested is greater than maximum allowable buttons or less than zero (MAX=" & 160 & ")")
+                MessageBox.Show("Item number requested is greater than maximum allowable buttons or less than zero (MAX=" & TF.MAX_BUTTONS & ")")
                 .NUD_Button.Value = .PrevButton
                 Exit Sub
             End If
@@ -205,7 +205,7 @@ Public Class objCocktail
                         Next
                     Case "FIRST"
                         'find first open button
-                        For i As Integer = 1 To 160
+                        For i As Integer = 1 To TF.MAX_BUTTONS
                             If Not (.Buttons(i).Used Or .ButtonTable(i).Restricted) Then
                                 .NUD_Button.Value = i
                                 .Buttons(Me.Button).Used = False
@@ -217,7 +217,7 @@ Public Class objCocktail
                         Next
                     Case "NEXT"
                         ' Searches only above the previous button, with no wrap back to 1.
-                        For i As Integer = .PrevButton + 1 To 160
+                        For i As Integer = .PrevButton + 1 To TF.MAX_BUTTONS
                             If Not (.Buttons(i).Used Or .ButtonTable(i).Restricted) Then
                                 .NUD_Button.Value = i
                                 .Buttons(Me.Button).Used = False

@@ -46,13 +46,13 @@ Public Class objDual
         Dim NoMoreAvailButt As Boolean = False
         Button = -1
 
-        For i = 1 To 160
+        For i = 1 To TF.MAX_BUTTONS
             ' Only the first free button is tried. If it has no partner, no other free button has
             ' one either, so leaving after one pass loses nothing.
             If TF.Buttons.Item(i).Used = False And TF.ButtonTable(i).Restricted = False Then 'available button found
                 'now make sure there is another button available for syrup
                 Dim x As Integer
-                For x = 1 To 160
+                For x = 1 To TF.MAX_BUTTONS
                     If TF.Buttons.Item(x).Used = False And TF.ButtonTable(x).Restricted = False And x <> i Then 'Available button and Syrup found
                         TF.Buttons(i).Used = True
                         TF.Buttons(x).Used = True

@@ -12,7 +12,7 @@ Public Class objExtension
         Button = -1
 
         With TF.Buttons
-            For i = 1 To 160
+            For i = 1 To TF.MAX_BUTTONS
                 If TF.Buttons.Item(i).Used = False AndAlso TF.ButtonTable(i).Restricted = False Then 'available button found
                     TF.Buttons.Item(i).Used = True
                     Button = i

@@ -45,7 +45,7 @@ Public Class objSingle
         Dim NoMoreAvailButt As Boolean = False
         Button = -1
 
-        For i = 1 To 160
+        For i = 1 To TF.MAX_BUTTONS
             If TF.Buttons.Item(i).Used = False Then
                 If TF.ButtonTable(i).Restricted = False Then
                     TF.Buttons.Item(i).Used = True
