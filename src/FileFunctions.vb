@@ -41,7 +41,6 @@ Module FileFunctions
         Try
             Dim Files() As String = IO.Directory.GetFiles(SourceDirectory)
             For i = 0 To UBound(Files)
-                Dim FileName As String = Files(i).Substring(Files(i).LastIndexOf("\") + 1)
                 ' File.Copy does not overwrite: an existing target throws, the later files are not
                 ' copied, and the exception goes on to the caller.
                 IO.File.Copy(Files(i), DestinationDirectory & "\" & Files(i).Substring(Files(i).LastIndexOf("\") + 1))

@@ -24,7 +24,6 @@ Module Load_Save_Setup
     ''' </summary>
     Friend Sub SaveSetup(ByVal FileName As String)
 
-        'Step 1 - Get current selectivity information
         With TF
             ' SaveButtonTable sets DisableEvents back to False at its end, so events are on again
             ' when this returns.
@@ -116,8 +115,6 @@ LTEXTLoad:
             Dim objReader As New StreamReader(Filename)
             Try
                 .DisableEvents = True
-                Dim Lookup As Boolean = False
-                Dim goBackwards As Boolean = True
                 .Initialize()
                 Dim lstGlassNames As New List(Of String)
 
@@ -135,7 +132,6 @@ LTEXTLoad:
                     Dim iSubSub As Integer = 0
                     If UBound(sVer(1).Split(".")) = 2 Then iSubSub = CInt(sVer(1).Split(".")(2))
 
-                    Dim iCockCount As Integer = 0
 
                     While (objReader.Peek() <> -1)
 
@@ -191,7 +187,6 @@ LTEXTLoad:
                                 End If
                             Case "SINGLE BUTTONS"
                                 objReader.ReadLine()
-                                Dim ButtNum As Integer = 0
                                 While (objReader.Peek() <> -1)
                                     Dim Line() As String = objReader.ReadLine.Split(vbTab)
                                     ' Singles end on a blank line or a "-1" first field; duals end
@@ -216,11 +211,9 @@ LTEXTLoad:
                                     newSingle.Brand_Line3 = Line(3)
                                     newSingle.Type = Line(4)
                                     .Singles.Add(newSingle)
-                                    ButtNum = ButtNum + 1
                                 End While
                             Case "DUAL BUTTONS"
                                 objReader.ReadLine()
-                                Dim ButtNum As Integer = 0
                                 While (objReader.Peek() <> -1)
                                     Dim Line() As String = objReader.ReadLine.Split(vbTab)
                                     If Line(0) = "" Then Exit While
@@ -247,10 +240,8 @@ LTEXTLoad:
                                     newDual.Brand_Line3 = Line(4)
                                     newDual.Type = Line(5)
                                     .Duals.Add(newDual)
-                                    ButtNum = ButtNum + 1
                                 End While
                             Case "COCKTAILS"
-                                Dim ButtNum As Integer = 0
 
                                 While (objReader.Peek() <> -1)
                                     Dim newCock As New objCocktail
@@ -318,7 +309,6 @@ LTEXTLoad:
 
                                     .CockPageEnable(True)
                                     .CB_Cocktail.SelectedIndex = 0
-                                    iCockCount = iCockCount + 1
                                 End While
                         End Select
 
@@ -420,7 +410,6 @@ LTEXTLoad:
     ''' "**NONE**" are left out.
     ''' </summary>
     Friend Function GetSyrups() As List(Of objDual)
-        Dim Duals As List(Of objDual) = My.Forms.TF.Duals
         Dim Syrups As New List(Of objDual)
 
         For iIndex = 0 To My.Forms.TF.Duals.Count - 1
@@ -593,23 +582,16 @@ LTEXTLoad:
         Dim TF As DorsaLor.TF = My.Forms.TF
 
         Dim CPG(26) As List(Of objCocktail)
-        Dim CockPages(26) As List(Of objLiquorPage)
         Dim CockPages2(26) As List(Of objLiquorPage)
 
-        Dim Cocks As List(Of objCocktail)
 
         For CP = 0 To 26
             CPG(CP) = New List(Of objCocktail)
-            CockPages(CP) = New List(Of objLiquorPage)
             CockPages2(CP) = New List(Of objLiquorPage)
         Next CP
 
-        Cocks = TF.Cocks
 
         For iIndex = 0 To TF.Cocks.Count - 1
-            If iIndex = 23 Then
-                Dim bDummy As Boolean = True
-            End If
 
             ' The bucket is the letter's position: "A" gives 65 - 64 = 1 and "Z" gives 26.
             ' NameLine1 must be non-empty and start with a letter. "@" lands in bucket 0, which is
@@ -692,13 +674,11 @@ LTEXTLoad:
     ''' "SYRUP" matches the syrup page.
     ''' </summary>
     Friend Function FindStartPage(type As String, pages As List(Of objLiquorPage)) As Integer
-        Dim TF As DorsaLor.TF = My.Forms.TF
         For iIndex = 0 To pages.Count - 1
             If pages(iIndex).Type = type Then
                 Return pages(iIndex).TouchNum
             End If
         Next
-        TF = Nothing
         Return -1
     End Function
 #End Region
@@ -739,8 +719,6 @@ LTEXTLoad:
 
 
             'CREATE MENU BUTTON REFERENCE TABLE
-            'Check for Cocktail Folder
-            Dim bCockFolders As Boolean = True
 
             'Create Folder Counters
             Dim CockFolder(26) As Integer
@@ -783,7 +761,6 @@ LTEXTLoad:
 
             'Check for Cocktail Folder
             If .Cocks.Count > 0 Then
-                bCockFolders = True
                 For CFIndex = 0 To .Cocks.Count - 1
                     ' This uses the same first-letter mapping as BuildCocktailPages, so a non-zero
                     ' count here means that letter's page list is non-empty and CockPages(tBtn)(0)
@@ -1515,7 +1492,6 @@ LTEXTLoad:
             Next
 
             oWrite.Close()
-            Dim FTC As String = GetDirectoryfromFilename(Application.ExecutablePath) & "\ELECTRONIC ASSEMBLY LCD Tools\ediptftcomp.exe"
 
             Dim FTCompile As New Process
             FTCompile.StartInfo.FileName = GetDirectoryfromFilename(Application.ExecutablePath) & "\ELECTRONIC ASSEMBLY LCD Tools\ediptftcomp.exe"
@@ -1525,8 +1501,7 @@ LTEXTLoad:
             ' code but 0 is a failed compile, and no .df is sent.
             FTCompile.Start()
             FTCompile.WaitForExit()
-            Dim iExitCode As Integer = FTCompile.ExitCode
-            If iExitCode <> 0 Then
+            If FTCompile.ExitCode <> 0 Then
                 'Compile Failed
                 MessageBox.Show("Compile failed")
             Else
@@ -1647,7 +1622,6 @@ LTEXTLoad:
         Dim DFNumBytes As Integer = 255
 
         Dim objFile As New FileInfo(filename)
-        Dim sngFileLen As Long = objFile.Length
         Dim ffstream As New FileStream(filename, FileMode.Open, FileAccess.Read)
         Dim objReader As New BinaryReader(ffstream)
         Dim fileBytes() As Byte = objReader.ReadBytes(objFile.Length)
@@ -1665,17 +1639,17 @@ LTEXTLoad:
             ' At least 255 bytes remain, so a full chunk is copied. For example, 600 bytes (UBound
             ' 599) go out as 0-254, 255-509 and a last chunk of 90 bytes (510-599).
             If (UBound(fileBytes) - iIndex >= DFNumBytes - 1) Then
-                For BtnIndex As Integer = 0 To DFNumBytes - 1
-                    aSendBytes(BtnIndex) = fileBytes(iIndex)
+                For ByteIndex As Integer = 0 To DFNumBytes - 1
+                    aSendBytes(ByteIndex) = fileBytes(iIndex)
                     iIndex = iIndex + 1
-                Next BtnIndex
+                Next ByteIndex
             Else
                 ' ReDim shrinks the buffer to the bytes left; this is always the final pass.
                 ReDim aSendBytes(UBound(fileBytes) - iIndex)
-                For BtnIndex As Integer = 0 To UBound(aSendBytes)
-                    aSendBytes(BtnIndex) = fileBytes(iIndex)
+                For ByteIndex As Integer = 0 To UBound(aSendBytes)
+                    aSendBytes(ByteIndex) = fileBytes(iIndex)
                     iIndex = iIndex + 1
-                Next BtnIndex
+                Next ByteIndex
             End If
             Data_Transfer_Screen.UpdateStatus(0, 1)
 
@@ -1738,7 +1712,6 @@ LTEXTLoad:
         With TF
             Try
                 .DGV_ButtonTable.Rows.Clear()
-                Dim iButtonTable As objButtonTable = My.Forms.TF.ButtonTable
                 For iIndex As Integer = 1 To TF.MAX_BUTTONS
                     Dim newRow As New Windows.Forms.DataGridViewRow
                     newRow.CreateCells(.DGV_ButtonTable)
@@ -1844,7 +1817,6 @@ LEndNowLOad:
             Dim oNodeList As Xml.XmlNodeList
             Dim oNode As Xml.XmlNode
 
-            Dim oldEventState As Boolean = .DisableEvents
             .DisableEvents = True
             Try
                 Dim iButtonTable As objButtonTable = .ButtonTable
@@ -1882,7 +1854,6 @@ LEndNowLOad:
                             End Try
                     End Select
                 Next
-                iButtonTable = Nothing
 
             Catch
                 MessageBox.Show("Error Loading Button Table")
@@ -1900,8 +1871,6 @@ LEndNowLOad:
         With TF
             .DisableEvents = True
             Try
-                Dim Lookup As Boolean = False
-                Dim goBackwards As Boolean = True
                 If ForceName <> "" Then
                     .ButtonTable.Name = ForceName
                     My.Forms.TF.CB_ButtonTables.Text = ForceName
@@ -1920,7 +1889,6 @@ LEndNowLOad:
                         ' table.
                         objReader.ReadLine()
                         objReader.ReadLine()
-                        Dim iButt As Integer = 0
                         While (objReader.Peek() <> -1)
                             Line = objReader.ReadLine().Split(vbTab)
                             If Line(0) = "" Then Exit While
@@ -1971,8 +1939,6 @@ LEndNowLOad:
             Try
                 'first copy the front of the setup file
                 .DisableEvents = True
-                Dim Lookup As Boolean = False
-                Dim goBackwards As Boolean = True
                 Dim objNewWriter As New StreamWriter(FileName)
                 While (objReader.Peek() <> -1)
                     Dim Line As String = objReader.ReadLine()
@@ -2029,8 +1995,6 @@ LEndNowLOad:
             Try
                 'first copy the front of the setup file
                 .DisableEvents = True
-                Dim Lookup As Boolean = False
-                Dim goBackwards As Boolean = True
                 Dim objNewWriter As New StreamWriter(FileName)
                 While (objReader.Peek() <> -1)
                     Dim Line As String = objReader.ReadLine()

@@ -119,11 +119,6 @@ Module SerialFunctions
     Friend Function ValidSP_Package(ByVal packet As String)
         Dim check As Byte = 0
         If packet.Length = 0 Then Return False
-        Dim barr(CInt(UBound(packet.ToCharArray))) As Byte
-
-        For x As Integer = 0 To UBound(packet.ToCharArray)
-            barr(x) = Asc(packet.ToCharArray()(x))
-        Next
 
         For x As Integer = 0 To packet.Length - 2
             check += Asc(packet.Substring(x, 1))
@@ -144,7 +139,6 @@ Module SerialFunctions
                 WriteByteArraytoSerialPort(test)
                 If SerialCheckSuccess Then
                     Threading.Thread.Sleep(100)
-                    Dim blah As Integer = TF.SerialPort1.BytesToRead
                     Dim levelmeter As String = TF.SerialPort1.ReadExisting
                     If ValidSP_Package(levelmeter) Then
                         Return True
@@ -190,9 +184,7 @@ Module SerialFunctions
     End Function
 
     Friend Function FindScreen(Optional ByVal COMport As String = Nothing) As String
-        Dim GoodPorts As New List(Of String)
         Dim currentport As String
-        Dim x As Integer = 0
 
         ' In VB an empty string also equals Nothing, so "" scans every port as well.
         If COMport = Nothing Then
@@ -536,7 +528,6 @@ Module SerialFunctions
         Dim Single1 As New objSingle
         Dim dual1 As New objDual
         Dim cock1 As New objCocktail
-        Dim TBCname As String = ""
 
         ' Screens up to 1.33 mark duals with J or M and skip "*" entries. Later screens use S/D/C
         ' and throw on any other type letter.
@@ -623,11 +614,11 @@ Module SerialFunctions
         ' Colours are one byte each: bytes 0 to 9 for singles, 10 and 11 for duals, and 12 for the
         ' cocktail. The reply therefore needs at least 13 bytes, and a colour may be 0.
         For x As Integer = 1 To 10
-            TF.ButtonColors_Singles(x) = CInt(temp(x - 1))
+            TF.ButtonColors_Singles(x) = temp(x - 1)
         Next
 
         For x As Integer = 1 To 2
-            TF.ButtonColors_Duals(x) = CInt(temp(10 + x - 1))
+            TF.ButtonColors_Duals(x) = temp(10 + x - 1)
         Next
 
         TF.ButtonColors_Cocktail = temp(12)

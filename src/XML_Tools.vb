@@ -117,8 +117,6 @@ Module XML_Tools
                 ' The Finally below resets DisableEvents and calls RefreshUI, also after a
                 ' Return False.
                 .DisableEvents = True
-                Dim AddressConflict As Boolean = False
-                Dim GoodToLoadCocktailsAndExtensions As Boolean = True
                 Dim MissingGlasses As New List(Of String)
                 ' Initialize runs before the file is parsed. Malformed XML therefore fails after
                 ' Initialize has already run, and the outer Catch returns False.
