@@ -582,12 +582,12 @@ LTEXTLoad:
         Dim TF As DorsaLor.TF = My.Forms.TF
 
         Dim CPG(26) As List(Of objCocktail)
-        Dim CockPages2(26) As List(Of objLiquorPage)
+        Dim CockPages(26) As List(Of objLiquorPage)
 
 
         For CP = 0 To 26
             CPG(CP) = New List(Of objCocktail)
-            CockPages2(CP) = New List(Of objLiquorPage)
+            CockPages(CP) = New List(Of objLiquorPage)
         Next CP
 
 
@@ -596,8 +596,8 @@ LTEXTLoad:
             ' The bucket is the letter's position: "A" gives 65 - 64 = 1 and "Z" gives 26.
             ' NameLine1 must be non-empty and start with a letter. "@" lands in bucket 0, which is
             ' never paged, and other characters fall outside the array and throw.
-            Dim iWell As Integer = Asc(TF.Cocks(iIndex).NameLine1.Substring(0, 1).ToUpper) - 64
-            CPG(iWell).Add(TF.Cocks(iIndex))
+            Dim iLetter As Integer = Asc(TF.Cocks(iIndex).NameLine1.Substring(0, 1).ToUpper) - 64
+            CPG(iLetter).Add(TF.Cocks(iIndex))
         Next iIndex
 
 
@@ -659,13 +659,13 @@ LTEXTLoad:
                             End If
                         Next BtnIndex
                     End If
-                    CockPages2(L2).Add(NewCockPage)
+                    CockPages(L2).Add(NewCockPage)
                 Next ptCock
             End If
         Next L2
         ' The result is indexed by letter 1-26, and slot 0 stays empty. CompileKMC reads element
         ' (0) of a letter's list only when CockFolder counted a cocktail for that letter.
-        Return CockPages2
+        Return CockPages
     End Function
 
     ''' <summary>
@@ -1145,9 +1145,9 @@ LTEXTLoad:
             oWrite.WriteLine("Touch: Cocktail_Menu")
             oWrite.WriteLine("#MN Cocktail_Menu")
 
-            For C_CocktailPS As Integer = 0 To liquorPages.Count - 1
+            For C_LiquorPage As Integer = 0 To liquorPages.Count - 1
 
-                oWrite.WriteLine("Touch: " & liquorPages(C_CocktailPS).TouchNum)
+                oWrite.WriteLine("Touch: " & liquorPages(C_LiquorPage).TouchNum)
                 oWrite.WriteLine("#DL")
                 oWrite.WriteLine("#AL 0, 0")
                 oWrite.WriteLine("ButtSize_X = 91")
@@ -1156,7 +1156,7 @@ LTEXTLoad:
                 oWrite.WriteLine("spcr_Y = 8")
                 oWrite.WriteLine("#AF 10" & vbTab & "; Set font no. 5 for buttons")
                 oWrite.WriteLine("#FA WHITE, BLACK;" & vbTab & ";Set Text Color")
-                If liquorPages(C_CocktailPS).Type = "SYRUP" Then
+                If liquorPages(C_LiquorPage).Type = "SYRUP" Then
                     oWrite.WriteLine("#FE WHITE,WHITE,5,WHITE,WHITE,YELLOW" & vbTab & ";Set button color")
                 Else
                     oWrite.WriteLine("#FE WHITE,WHITE,BLUE,WHITE,WHITE,YELLOW" & vbTab & ";Set button color")
@@ -1173,10 +1173,10 @@ LTEXTLoad:
                         ' 0, so button 0 can never be shown. Drawing stops at the first empty
                         ' slot, which relies on BuildLiquorPages filling slots from 0 upward
                         ' without gaps.
-                        If liquorPages(C_CocktailPS).ButtonTouchMakro(indexBtn) <> Nothing Then
+                        If liquorPages(C_LiquorPage).ButtonTouchMakro(indexBtn) <> Nothing Then
                             oWrite.WriteLine("Col =" & ColDraw)
                             oWrite.WriteLine("Row =" & RowDraw)
-                            oWrite.WriteLine("#AT spcr_X*col+(col-1)*ButtSize_X, spcr_Y*Row+(Row-1)*ButtSize_Y, spcr_X*col+ButtSize_X*col, spcr_Y*Row+ButtSize_Y*Row, None, " & liquorPages(C_CocktailPS).ButtonTouchMakro(indexBtn) & ", ""C" & liquorPages(C_CocktailPS)(indexBtn) & """")
+                            oWrite.WriteLine("#AT spcr_X*col+(col-1)*ButtSize_X, spcr_Y*Row+(Row-1)*ButtSize_Y, spcr_X*col+ButtSize_X*col, spcr_Y*Row+ButtSize_Y*Row, None, " & liquorPages(C_LiquorPage).ButtonTouchMakro(indexBtn) & ", ""C" & liquorPages(C_LiquorPage)(indexBtn) & """")
                         Else
                             ' Setting RowDraw past 3 and leaving the inner loop ends both loops at
                             ' once.
@@ -1188,12 +1188,12 @@ LTEXTLoad:
 
                 ' Liquor pages get only a NEXT button, at col 4 row 4. MnInsertPS_BackButtons
                 ' fills cols 1-3 of that row with the pour-size switches and col 5 with BACK.
-                If liquorPages(C_CocktailPS).NextPage <> Nothing Then
+                If liquorPages(C_LiquorPage).NextPage <> Nothing Then
                     oWrite.WriteLine("Col = 4")
                     oWrite.WriteLine("Row = 4")
                     oWrite.WriteLine("#FA BLACK, BLACK;" & vbTab & ";Set Text Color")
                     oWrite.WriteLine("#FE WHITE,WHITE,GREEN,WHITE,WHITE,YELLOW" & vbTab & ";Set button color")
-                    oWrite.WriteLine("#AT spcr_X*col+(col-1)*ButtSize_X, spcr_Y*Row+(Row-1)*ButtSize_Y, spcr_X*col+ButtSize_X*col, spcr_Y*Row+ButtSize_Y*Row, None, " & liquorPages(C_CocktailPS).NextPage & ", ""NEXT""")
+                    oWrite.WriteLine("#AT spcr_X*col+(col-1)*ButtSize_X, spcr_Y*Row+(Row-1)*ButtSize_Y, spcr_X*col+ButtSize_X*col, spcr_Y*Row+ButtSize_Y*Row, None, " & liquorPages(C_LiquorPage).NextPage & ", ""NEXT""")
                 End If
 
 
@@ -1204,23 +1204,23 @@ LTEXTLoad:
                 ' A pour block is written for every button on the page, and #MT then returns to
                 ' this page's number after pouring.
                 For sButt As Integer = 0 To 15
-                    If liquorPages(C_CocktailPS).ButtonTouchMakro(sButt) <> Nothing Then
-                        oWrite.WriteLine("Touch: " & liquorPages(C_CocktailPS).ButtonTouchMakro(sButt))
+                    If liquorPages(C_LiquorPage).ButtonTouchMakro(sButt) <> Nothing Then
+                        oWrite.WriteLine("Touch: " & liquorPages(C_LiquorPage).ButtonTouchMakro(sButt))
                         ' Rolled buttons send ROLL_CHAR before the address and others send
                         ' REG_POUR. The address comes from the button table entry with the same
                         ' number, so every assigned button needs an entry in 1-160.
-                        If .ButtonTable(liquorPages(C_CocktailPS).ButtonTouchMakro(sButt)).Rolled Then
-                            oWrite.WriteLine("#SB ROLL_CHAR," & .ButtonTable(liquorPages(C_CocktailPS).ButtonTouchMakro(sButt)).Address)
+                        If .ButtonTable(liquorPages(C_LiquorPage).ButtonTouchMakro(sButt)).Rolled Then
+                            oWrite.WriteLine("#SB ROLL_CHAR," & .ButtonTable(liquorPages(C_LiquorPage).ButtonTouchMakro(sButt)).Address)
                         Else
-                            oWrite.WriteLine("#SB REG_POUR," & .ButtonTable(liquorPages(C_CocktailPS).ButtonTouchMakro(sButt)).Address)
+                            oWrite.WriteLine("#SB REG_POUR," & .ButtonTable(liquorPages(C_LiquorPage).ButtonTouchMakro(sButt)).Address)
                         End If
                         oWrite.WriteLine("#MN MnPourAnimation")
-                        oWrite.WriteLine("#MT " & liquorPages(C_CocktailPS).TouchNum)
+                        oWrite.WriteLine("#MT " & liquorPages(C_LiquorPage).TouchNum)
                     End If
                 Next
 
                 oWrite.WriteLine()
-            Next C_CocktailPS
+            Next C_LiquorPage
 
 
             'READ LIST OF COCK PAGES AND FILL SUB AREA FOR EACH LETTER

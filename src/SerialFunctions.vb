@@ -139,8 +139,8 @@ Module SerialFunctions
                 WriteByteArraytoSerialPort(test)
                 If SerialCheckSuccess Then
                     Threading.Thread.Sleep(100)
-                    Dim levelmeter As String = TF.SerialPort1.ReadExisting
-                    If ValidSP_Package(levelmeter) Then
+                    Dim reply As String = TF.SerialPort1.ReadExisting
+                    If ValidSP_Package(reply) Then
                         Return True
                     End If
                 End If

@@ -109,7 +109,7 @@ Public Class SerialTests
     End Sub
 
     <Fact>
-    Public Sub SerialJobsWithoutATowerChangeNothing()
+    Public Sub WriteAndDownloadWithoutATowerChangeNothing()
         Dim Main As TF = Start()
         Main.BUTT_Add_Single.PerformClick()
         Assert.Equal({"Serial error. Check that unit is on and cable connected"}, Answering(Sub() Main.WritekmcToolStripMenuItem.PerformClick()))
