@@ -38,16 +38,12 @@ Module FileFunctions
         My.Computer.FileSystem.GetFileInfo(file).IsReadOnly = ReadOnly_Setting
     End Sub
     Friend Sub CopyFilestoDirectory(ByVal SourceDirectory As String, ByVal DestinationDirectory As String)
-        Try
-            Dim Files() As String = IO.Directory.GetFiles(SourceDirectory)
-            For i = 0 To UBound(Files)
-                ' File.Copy does not overwrite: an existing target throws, the later files are not
-                ' copied, and the exception goes on to the caller.
-                IO.File.Copy(Files(i), DestinationDirectory & "\" & Files(i).Substring(Files(i).LastIndexOf("\") + 1))
-            Next
-        Catch ex As Exception
-            Throw
-        End Try
+        Dim Files() As String = IO.Directory.GetFiles(SourceDirectory)
+        For i = 0 To UBound(Files)
+            ' File.Copy does not overwrite: an existing target throws, the later files are not
+            ' copied, and the exception goes on to the caller.
+            IO.File.Copy(Files(i), DestinationDirectory & "\" & Files(i).Substring(Files(i).LastIndexOf("\") + 1))
+        Next
     End Sub
     Friend Sub CommonDocumentsFolderSetPermissions(ByVal foldername As String)
         If IO.Directory.Exists(foldername) = False Then Exit Sub
